@@ -443,6 +443,38 @@ Public Class Form1
     End Sub
 
 
+    ' Gestione dell'evento zoom 100%
+    Private Sub btnZoom100_Click(sender As Object, e As EventArgs)
+
+        txtInfoImmagine.Visible = False
+
+        ' After an odd number of quarter turns the real size has its sides swapped.
+        If chkImmagineRuotata Then
+            dimensione = New Size(dimensioneOriginale.Height, dimensioneOriginale.Width)
+        Else
+            dimensione = dimensioneOriginale
+        End If
+
+        pbSchermo.Size = dimensione
+
+        Centra()
+
+    End Sub
+
+
+    ' Gestione dell'evento zoom area visibile
+    Private Sub btnZoomEstensioni_Click(sender As Object, e As EventArgs)
+
+        txtInfoImmagine.Visible = False
+
+        ' As in VisualizzaImmagine, the Zoom size mode keeps the aspect ratio inside the panel.
+        pbSchermo.Size = pnlSchermo.Size
+
+        Centra()
+
+    End Sub
+
+
     ' Gestione dell'evento info immagini 
     Private Sub btnInfo_Click(sender As Object, e As EventArgs) Handles btnInfo.Click
 
@@ -688,6 +720,23 @@ Public Class Form1
 
     Private Sub pbSchermo_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles pbSchermo.MouseLeave
         pbSchermo.Cursor = Cursors.Arrow
+    End Sub
+
+    Private Sub pbSchermo_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+
+        txtInfoImmagine.Visible = False
+
+        If e.Button = Windows.Forms.MouseButtons.Left Then
+
+            ' pbSchermo_MouseMove pans from this point.
+            puntoIniziale = e.Location
+
+            If lista.Count > 0 AndAlso (pbSchermo.Width > pnlSchermo.Width OrElse pbSchermo.Height > pnlSchermo.Height) Then
+                pbSchermo.Cursor = cursorePugno
+            End If
+
+        End If
+
     End Sub
 
     Private Sub pbSchermo_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pbSchermo.MouseMove
