@@ -53,6 +53,16 @@ Partial Public Class ImageViewer
   ''' </summary>
   Public Event ScrollPositionChanged As EventHandler
   Public Event ScrollPositionChanging(ByVal sender As Object, ByVal e As ScrollPosChangeEventArgs)
+
+  Public Sub New()
+    MyBase.New()
+    InitializeComponent()
+    m_ScaleSize = New SizeF(1, 1)
+    m_AutoScroll = True
+    m_LButtonDragAction = MouseDragAction.ScrollImage
+    SetStyle(ControlStyles.ResizeRedraw Or ControlStyles.OptimizedDoubleBuffer Or ControlStyles.AllPaintingInWmPaint, True)
+  End Sub
+
   Protected m_Image As Image
   ''' <summary>
   ''' Image size after scaling, in screen pixels. For example, 800x600 at scale 1.5 gives 1200x900.
@@ -106,10 +116,19 @@ Partial Public Class ImageViewer
       Me.Invalidate()
     End Set
   End Property
-  Public ReadOnly Property Image() As Image
+  ''' <summary>
+  ''' The image is shown from the top-left at the current mode. It is converted on the first scroll,
+  ''' which disposes the image handed in.
+  ''' </summary>
+  Public Property Image() As Image
     Get
       Return m_Image
     End Get
+    Set(ByVal Value As Image)
+      m_Image = Value
+      m_bConvertResolution = False
+      ShowFromStart()
+    End Set
   End Property
 
 
@@ -139,10 +158,14 @@ Partial Public Class ImageViewer
       ScrollBy(0, 0)
     End Set
   End Property
-  Public ReadOnly Property DisplayMode() As DisplayMode
+  Public Property DisplayMode() As DisplayMode
     Get
       Return (m_DisplayMode)
     End Get
+    Set(ByVal Value As DisplayMode)
+      m_DisplayMode = Value
+      ShowFromStart()
+    End Set
   End Property
 
   ''' <summary>
@@ -200,7 +223,10 @@ Partial Public Class ImageViewer
       If Not m_bConvertResolution Then
         'We do not differ with RawFormat, actually image in graphic format will be lost, but that is what we want
         Dim g As Graphics = Me.CreateGraphics
-        Dim bmp As Image = New Bitmap(m_Image.Width, m_Image.Height, g)
+        ' The screen's resolution is copied onto a plain 32 bpp bitmap: Mono's libgdiplus crashes
+        ' when it rotates the premultiplied bitmap that New Bitmap(width, height, g) gives.
+        Dim bmp As New Bitmap(m_Image.Width, m_Image.Height)
+        bmp.SetResolution(g.DpiX, g.DpiY)
         g.Dispose()
         g = Graphics.FromImage(bmp)
         g.DrawImage(m_Image, _
@@ -422,6 +448,42 @@ Partial Public Class ImageViewer
     ScrollPosition = New Point(0, 0)
   End Sub
 
+  Private Sub ShowFromStart()
+    CalcFitScale()
+    ResetScroll()
+    SetScrollBarState()
+    Me.Invalidate()
+  End Sub
+
+  ''' <summary>
+  ''' In the fit modes m_ScaleSize is set to the scale that fits DisplaySize, so that scrolling uses
+  ''' the scale really shown. Normal and Stretch keep the current scale.
+  ''' </summary>
+  Private Sub CalcFitScale()
+    If m_Image Is Nothing Then Exit Sub
+    Dim fitWidth As Single = CSng(DisplaySize.Width / m_Image.Width)
+    Dim fitHeight As Single = CSng(DisplaySize.Height / m_Image.Height)
+    Dim scale As Single
+    Select Case m_DisplayMode
+      Case DisplayMode.FitWindow
+        scale = Math.Min(fitWidth, fitHeight)
+      Case DisplayMode.FitWidth
+        scale = fitWidth
+      Case DisplayMode.FitHeight
+        scale = fitHeight
+      Case Else
+        Exit Sub
+    End Select
+    If scale > 0 Then m_ScaleSize = New SizeF(scale, scale)
+  End Sub
+
+  Protected Function CalcDisplayMatrix() As Matrix
+    CalcFitScale()
+    Dim result As New Matrix
+    result.Scale(m_ScaleSize.Width, m_ScaleSize.Height)
+    Return result
+  End Function
+
   ''' <summary>
   ''' A Value outside Minimum to Maximum throws ArgumentOutOfRangeException, which is an
   ''' ArgumentException. The catch then pins the bar to the nearer end.
@@ -511,6 +573,7 @@ Partial Public Class ImageViewer
   End Sub
   Protected Overrides Sub OnResize(ByVal e As System.EventArgs)
     MyBase.OnResize(e)
+    CalcFitScale()
     SetScrollBarState()
     ScrollBy(0, 0)
   End Sub
