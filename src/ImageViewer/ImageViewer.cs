@@ -49,6 +49,6 @@ namespace ImageViewer
         {
         }
 
-        private String[] m_SupportedExt = { ".bmp", ".png", ".jpg", ".jpeg", ".gif", ".ico", "wdp", ".tiff", ".tif" };
+        private String[] m_SupportedExt = { ".bmp", ".png", ".jpg", ".jpeg", ".gif", ".ico", ".wdp", ".tiff", ".tif" };
     }
 }
