@@ -73,6 +73,36 @@ namespace ImageViewer
             return _parameter_FileSize.ToString() + " TB";
         }
 
+        /// <summary>
+        /// 序號越界時首尾相接
+        /// </summary>
+        internal static int GetWrappedIndex(int _parameter_Index, int _parameter_Length)
+        {
+            return ((_parameter_Index % _parameter_Length) + _parameter_Length) % _parameter_Length;
+        }
+
+        /// <summary>
+        /// BGRA 像素的亮度直方圖（256 級）
+        /// </summary>
+        internal static int[] GetHistogram(byte[] _parameter_BgraPixels)
+        {
+            int[] HistogramTemp = new int[256];
+            for (int Offset = 0; Offset + 3 < _parameter_BgraPixels.Length; Offset += 4)
+            {
+                HistogramTemp[(_parameter_BgraPixels[Offset] * 114 + _parameter_BgraPixels[Offset + 1] * 587 + _parameter_BgraPixels[Offset + 2] * 299) / 1000]++;
+            }
+            return HistogramTemp;
+        }
+
+        /// <summary>
+        /// 直方圖按最高一級縮放到指定高度
+        /// </summary>
+        internal static int[] GetHistogramHeights(int[] _parameter_Histogram, int _parameter_MaxHeight)
+        {
+            int MaxTemp = Math.Max(1, _parameter_Histogram.Max());
+            return _parameter_Histogram.Select(Count => (int)((long)Count * _parameter_MaxHeight / MaxTemp)).ToArray();
+        }
+
         internal static string[] GetFileNames(string _parameter_FileName)
         {
             _private_ImageDirectoryPath = Path.GetDirectoryName(_parameter_FileName);
