@@ -21,6 +21,7 @@ Public Class Form1Tests
             Assert.Equal(Path.Combine(cartella, "b.png"), f.pbSchermo.ImageLocation)
             Assert.Equal(New Size(50, 20), f.pbSchermo.Size)
             Assert.Equal("b.png", f.lblPercorso.Text)
+            Assert.Equal(3, CType(Leggi(f.PreviewSlideShow1, "_listaImmagini"), ArrayList).Count)
             Assert.Equal(Indice(f), f.PreviewSlideShow1.Indice)
             Assert.True(f.btnAvanti.Enabled)
         End Using
