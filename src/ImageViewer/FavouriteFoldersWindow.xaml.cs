@@ -242,6 +242,7 @@ namespace ImageViewer
                 confirmDeletion();
             if (listBox.SelectedItem != null && listBox.SelectedItem.GetType().Equals(typeof(Folders)) && !mainScreen)
             {
+                allFolders = ffWriter.readFolder();
                 Folders f = (listBox.SelectedItem as Folders);
                 ffWriter.removeSubFolderFromList(allFolders, f, currentMainFolder);
                 ffWriter.writeListToFile(allFolders);
@@ -321,6 +322,7 @@ namespace ImageViewer
             }
             if (e.Key.Equals(Key.Delete) && listBox.SelectedItem != null && listBox.SelectedItem.GetType().Equals(typeof(Folders)) && !mainScreen)
             {
+                allFolders = ffWriter.readFolder();
                 Folders f = (listBox.SelectedItem as Folders);
                 ffWriter.removeSubFolderFromList(allFolders, f, currentMainFolder);
                 ffWriter.writeListToFile(allFolders);

@@ -409,6 +409,7 @@ namespace ImageViewer
         /// </summary>
         private void unFavouriteImage_Click(object sender, RoutedEventArgs e)
         {
+            allImages = ffImageWriter.readFolder();
             ImageSet f = listBox.SelectedItem as ImageSet;
             while (ffImageWriter.checkImageExists(allImages, null, f))
             {
