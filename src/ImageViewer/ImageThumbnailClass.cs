@@ -315,6 +315,8 @@ namespace ImageViewer
 
         private TranslateTransform3D[] _private_ImageThumbnailPositionTransformCollection = new TranslateTransform3D[_private_const_ImageThumbnailGroupSize];
 
+        private RotateTransform3D[] _private_ImageThumbnailAngleTransformCollection = new RotateTransform3D[_private_const_ImageThumbnailGroupSize];
+
         private ScaleTransform3D[] _private_ImageThumbnailLoadingWaitSignalLightSwitchTransformCollection = new ScaleTransform3D[_private_const_ImageThumbnailGroupSize];
 
         private TextBlock[] _private_ImageThumbnailFileNameCollection = new TextBlock[_private_const_ImageThumbnailGroupSize];
@@ -623,6 +625,8 @@ namespace ImageViewer
 
             TranslateTransform3D TranslateTransform3DTemp2 = (TranslateTransform3D)System.Windows.Application.Current.Resources["Transform2"];
 
+            RotateTransform3D RotateTransform3DTemp0 = (RotateTransform3D)System.Windows.Application.Current.Resources["Transform0"];
+
             for (int IndexTemp = 0; IndexTemp < _private_const_ImageThumbnailGroupSize; IndexTemp++)
             {
                 _private_ImageThumbnailSourceCollection[IndexTemp] = new WriteableBitmap(_private_const_ImageThumbnailSize, _private_const_ImageThumbnailSize, 96, 96, PixelFormats.Bgra32, null);
@@ -630,6 +634,8 @@ namespace ImageViewer
                 _private_ImageThumbnailSwitchTransformCollection[IndexTemp] = ScaleTransform3DTemp1.Clone();
 
                 _private_ImageThumbnailPositionTransformCollection[IndexTemp] = TranslateTransform3DTemp2.Clone();
+
+                _private_ImageThumbnailAngleTransformCollection[IndexTemp] = RotateTransform3DTemp0.Clone();
 
                 _private_ImageThumbnailLoadingWaitSignalLightSwitchTransformCollection[IndexTemp] = ScaleTransform3DTemp1.Clone();
 
@@ -660,7 +666,7 @@ namespace ImageViewer
 
                 ModelVisual3D ModelVisual3DTemp2 = new ModelVisual3D()
                 {
-                    Transform = ((RotateTransform3D)System.Windows.Application.Current.Resources["Transform0"]).Clone()
+                    Transform = _private_ImageThumbnailAngleTransformCollection[IndexTemp]
                 };
 
                 ModelVisual3DTemp2.Children.Add(new ModelVisual3D()
@@ -1256,6 +1262,7 @@ namespace ImageViewer
 
                                 _private_ImageThumbnailPositionTransformCollection[IntImageIndexTemp].OffsetX = Math.Sin(DoubleAngleOffsetTemp) * IntOffsetTemp;
                                 _private_ImageThumbnailPositionTransformCollection[IntImageIndexTemp].OffsetZ = Math.Cos(DoubleAngleOffsetTemp) * IntOffsetTemp;
+                                ((AxisAngleRotation3D)_private_ImageThumbnailAngleTransformCollection[IntImageIndexTemp].Rotation).Angle = DoubleAngleOffsetTemp * 180 / Math.PI;
 
                                 _private_ParentWindow.Dispatcher.BeginInvoke(DispatcherPriority.ContextIdle, new Action<int, string>((_IndexTemp, _ImageFilePath) =>
                                     {
