@@ -212,7 +212,7 @@ namespace ImageViewer
             {
                 foreach (List<string> folderInfo in allFolders)
                 {
-                    if (string.Equals(folderInfo[0], folder.FolderName, StringComparison.CurrentCultureIgnoreCase))
+                    if (string.Equals(folderInfo[0], folder.FolderName, StringComparison.CurrentCultureIgnoreCase) && newFolderStructure.Count > 0) //the first 'default' folder itself stays
                     {
                         folderInfo.RemoveAt(0); //remove folder name
                         newFolderStructure[0].AddRange(folderInfo); //add items to first 'default' folder
@@ -225,7 +225,7 @@ namespace ImageViewer
             }
 
             allFolders.Clear();
-            allFolders = newFolderStructure;
+            allFolders.AddRange(newFolderStructure);
             writeListToFile(allFolders);
         }
 

@@ -421,6 +421,7 @@ namespace ImageViewer
         {
             Folders f = (listBox.SelectedItem as Folders);
             String path = f.FolderPath;
+            if (path == null) return; //a top-level favourite folder has no path to open
             ProcessStartInfo startInfo = new ProcessStartInfo();
             startInfo.FileName = "explorer.exe";
             startInfo.Arguments = "\"" + path + "\"";
@@ -575,7 +576,7 @@ namespace ImageViewer
 
         private void RightBtn_Click(object sender, RoutedEventArgs e)
         {
-            if (currentMainFolder != null && mainScreen)
+            if (!String.IsNullOrEmpty(currentMainFolder) && mainScreen)
             {
                 List<String> subFolders = ffWriter.getSubFolderList(currentMainFolder);
                 listBox.Items.Clear();

@@ -154,7 +154,7 @@ namespace ImageViewer
             {
                 foreach (List<object> folderInfo in allFolders)
                 {
-                    if (string.Equals(folderInfo[0] as string, folder.FolderName, StringComparison.CurrentCultureIgnoreCase))
+                    if (string.Equals(folderInfo[0] as string, folder.FolderName, StringComparison.CurrentCultureIgnoreCase) && newFolderStructure.Count > 0) //the first 'default' folder itself stays
                     {
                         folderInfo.RemoveAt(0); //remove folder name
                         newFolderStructure[0].AddRange(folderInfo); //add items to first 'default' folder
@@ -167,7 +167,7 @@ namespace ImageViewer
             }
 
             allFolders.Clear();
-            allFolders = newFolderStructure;
+            allFolders.AddRange(newFolderStructure);
             writeListToFile(allFolders);
         }
 

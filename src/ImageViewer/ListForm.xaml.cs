@@ -538,8 +538,8 @@ namespace ImageViewer
                         {
                             img.Source = new BitmapImage(new Uri(@"pack://application:,,,/Images/transparent.png"));
                         }
-                        int width = Convert.ToInt32(img.ActualWidth);
-                        int height = Convert.ToInt32(img.ActualHeight);
+                        int width = (img.Source as BitmapSource).PixelWidth;
+                        int height = (img.Source as BitmapSource).PixelHeight;
                         img.Width = 150; //limiting the width to 150
                         img.Height = 150; //limiting the height to 150
                         img.Tag = fi.FullName;

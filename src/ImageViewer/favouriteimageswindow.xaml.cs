@@ -563,14 +563,14 @@ namespace ImageViewer
         }
 
         /// <summary>
-        /// If we are clicked inside the screen and the current folder is not null, we can use the right button to go into the specified folder.
+        /// If we are clicked inside the screen and the current folder is not null or empty, we can use the right button to go into the specified folder.
         /// Otherwise, nothing will happen.
         /// </summary>
         /// <param name="sender">The button that we are currently in</param>
         /// <param name="e">The event that are called when right button are being pressed</param>
         private void RightBtn_Click(object sender, RoutedEventArgs e)
         {
-            if (mainScreen && currentMainFolder != null)
+            if (mainScreen && !string.IsNullOrEmpty(currentMainFolder))
             {
                 List<ImageSet> selectedList = ffWriter.getFolderFromList(allFolders, currentMainFolder);
                 listBox.ItemTemplate = (DataTemplate)FindResource("MyImagesItemTemplate");

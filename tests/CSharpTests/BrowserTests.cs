@@ -2,6 +2,9 @@ using System;
 using System.Collections.Generic;
 using System.IO;
 using System.Linq;
+using System.Reflection;
+using System.Reflection.Emit;
+using System.Runtime.Serialization;
 using ImageViewer;
 using Xunit;
 
@@ -84,5 +87,59 @@ public class BrowserTests : IDisposable
         Assert.Equal(new[] { "/pictures/cat.jpg" }, vault.findTag(tags, "summer").Paths);
         Assert.Contains("\t", File.ReadAllText("logs/tagVault.txt"));
         Assert.DoesNotContain("cat", File.ReadAllText("logs/tagVault.txt"));
+    }
+
+    // Mono has no WPF: an empty Image in a PresentationFramework made here lets Folders and ImageSet
+    // load, and a Folders is made without its constructor, which builds a WPF image.
+    static readonly Lazy<Assembly> Wpf = new Lazy<Assembly>(() =>
+    {
+        AssemblyBuilder wpf = AppDomain.CurrentDomain.DefineDynamicAssembly(new AssemblyName("PresentationFramework"), AssemblyBuilderAccess.Run);
+        wpf.DefineDynamicModule("PresentationFramework").DefineType("System.Windows.Controls.Image", TypeAttributes.Public).CreateType();
+        return wpf;
+    });
+
+    static BrowserTests()
+    {
+        AppDomain.CurrentDomain.AssemblyResolve += (sender, e) => e.Name.StartsWith("PresentationFramework,") ? Wpf.Value : null;
+    }
+
+    static Folders Folder(string name)
+    {
+        var folder = (Folders)FormatterServices.GetUninitializedObject(typeof(Folders));
+        folder.FolderName = name;
+        return folder;
+    }
+
+    [Fact]
+    public void RemovingAFavouriteFolderKeepsTheCallersListAndMovesEntriesIntoDefault()
+    {
+        var writer = new FavouriteFolderWriter();
+        writer.createFolder("Holidays");
+        writer.createFolder("Cats");
+        List<List<string>> folders = writer.readFolder();
+        folders[1].Add("beach");
+        writer.removeFolderFromList(folders, Folder("Holidays"), false);
+        Assert.Equal(new[] { new List<string> { "Default", "beach" }, new List<string> { "Cats" } }, folders);
+        Assert.Equal(folders, writer.readFolder());
+
+        writer.removeFolderFromList(folders, Folder("Default"), false);
+        Assert.Equal(new[] { new List<string> { "Default", "beach" }, new List<string> { "Cats" } }, writer.readFolder());
+        writer.removeFolderFromList(folders, Folder("Cats"), true);
+        Assert.Equal(new[] { new List<string> { "Default", "beach" } }, folders);
+    }
+
+    [Fact]
+    public void RemovingAFavouriteImageFolderKeepsTheCallersListAndMovesImagesIntoDefault()
+    {
+        var writer = new FavouriteImageWriter();
+        writer.createFolder("Holidays");
+        List<List<object>> folders = writer.readFolder();
+        writer.addImagesToFolder(folders, "Holidays", new ViewModel.ImageSet { ImagePath = "/pictures/beach.jpg" });
+        writer.removeFolderFromList(folders, Folder("Holidays"), false);
+        Assert.Equal(new[] { "Default" }, folders.Select(f => f[0]));
+        Assert.Equal("/pictures/beach.jpg", writer.getFolderFromList(writer.readFolder(), "Default").Single().ImagePath);
+
+        writer.removeFolderFromList(folders, Folder("Default"), false);
+        Assert.Equal("/pictures/beach.jpg", writer.getFolderFromList(writer.readFolder(), "Default").Single().ImagePath);
     }
 }
