@@ -37,6 +37,7 @@ namespace ImageViewer
 			base.Dispose( disposing );
 		}
 
+		[STAThread]
 		static void Main() 
 		{
 			Application.Run(new Form1());
@@ -67,7 +68,9 @@ namespace ImageViewer
 			if(selectedFileIndex < selectedFiles.Length)
 			{
 				Image tempImage = System.Drawing.Image.FromFile(selectedFiles[selectedFileIndex]);
+				Image previousImage = pictureBox1.Image;
 				pictureBox1.Image = tempImage;
+				if (previousImage != null) previousImage.Dispose();
 				selectedFileIndex++;
 				// Each new picture starts unzoomed.
 				zoomFactor = 1.0f;
@@ -85,12 +88,14 @@ namespace ImageViewer
 			{
 				return;
 			}
-			Bitmap bm = new Bitmap(pictureBox1.Width, pictureBox1.Height);
-			Graphics g = pictureBox1.CreateGraphics();
-			// Only the top-left part of the source, 1/zoomFactor of its size, is stretched over
-			// the box, so the zoom is anchored at the top-left corner. At zoomFactor 2, a 1000x800
-			// photo shows its 500x400 corner.
-			g.DrawImage(pictureBox1.Image, new Rectangle(0, 0, pictureBox1.Width - 1, pictureBox1.Height - 1), 0, 0, pictureBox1.Image.Width / zoomFactor, pictureBox1.Image.Height / zoomFactor, GraphicsUnit.Pixel);
+			using (Bitmap bm = new Bitmap(pictureBox1.Width, pictureBox1.Height))
+			using (Graphics g = pictureBox1.CreateGraphics())
+			{
+				// Only the top-left part of the source, 1/zoomFactor of its size, is stretched over
+				// the box, so the zoom is anchored at the top-left corner. At zoomFactor 2, a 1000x800
+				// photo shows its 500x400 corner.
+				g.DrawImage(pictureBox1.Image, new Rectangle(0, 0, pictureBox1.Width - 1, pictureBox1.Height - 1), 0, 0, pictureBox1.Image.Width / zoomFactor, pictureBox1.Image.Height / zoomFactor, GraphicsUnit.Pixel);
+			}
 		}
 
 		private void timer2_Tick(object sender, System.EventArgs e)

@@ -45,6 +45,8 @@ public class SlideshowTests
         {
             Assert.Equal(FileWidth(form, 0), ShownWidth(form));
             Assert.Equal(1, Field(form, "selectedFileIndex"));
+            // The folder dialog needs a single-thread apartment.
+            Assert.NotNull(typeof(ImageViewer.Form1).GetMethod("Main", BindingFlags.NonPublic | BindingFlags.Static).GetCustomAttribute<STAThreadAttribute>());
         }
     }
 
@@ -54,8 +56,10 @@ public class SlideshowTests
         using (var form = Start(30, 50))
         {
             typeof(ImageViewer.Form1).GetField("zoomFactor", Private).SetValue(form, 1.5f);
+            Image first = ((PictureBox)Field(form, "pictureBox1")).Image;
             Call(form, "timer1_Tick");
             Assert.Equal(FileWidth(form, 1), ShownWidth(form));
+            Assert.Throws<ArgumentException>(() => first.Width);
             Assert.Equal(1.0f, Field(form, "zoomFactor"));
             Call(form, "timer1_Tick");
             Assert.Equal(FileWidth(form, 1), ShownWidth(form));
