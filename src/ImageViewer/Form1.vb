@@ -294,6 +294,8 @@ Public Class Form1
 
             Else
 
+                ' Nothing is left to show, so the slideshow stops.
+                Timer1.Enabled = False
                 pbSchermo.Image = My.Resources.NoImage
                 lblPercorso.Text = "(Percorso)"
                 lblPercorso.Location = New Point((Me.Width - lblPercorso.Width) / 2, lblPercorso.Location.Y)
@@ -637,14 +639,15 @@ Public Class Form1
     Private Sub PrintDocument1_PrintPage(sender As Object, e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage
 
         'Settaggio
-        img = New Bitmap(lista(indiceImmagine).ToString)
+        ' A copy of the picture shown, so any rotation applied on screen is printed too.
+        img = New Bitmap(pbSchermo.Image)
         ' The scale comes from dimensione, the size after zoom and rotation, not from the file.
         ' With margins 650x900 and dimensione 1300x900, scaleX is 0.5, so the print is 650x450.
         Dim scaleX As Double = e.MarginBounds.Width / dimensione.Width
         Dim scaleY As Double = e.MarginBounds.Height / dimensione.Height
-        ' An image that fits inside the margins is printed at its pixel size. It is centred on the
+        ' An image that fits inside the margins is printed at that size. It is centred on the
         ' whole page, not on the margin area.
-        Dim width As Integer = img.Width, height As Integer = img.Height
+        Dim width As Integer = dimensione.Width, height As Integer = dimensione.Height
         Dim x As Integer = 0, y As Integer = 0
 
         'Calcolo proporzione immagine

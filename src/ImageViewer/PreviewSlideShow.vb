@@ -51,6 +51,9 @@ Public Class PreviewSlideShow
     ''' Elimina tutte le immagini
     ''' </summary>
     Public Sub Reset()
+        For Each img As Image In _listaImmagini
+            img.Dispose()
+        Next
         _listaImmagini.Clear()
     End Sub
     ''' <summary>
@@ -114,7 +117,11 @@ Public Class PreviewSlideShow
             Next
         End If
         ' The centre frame stays hidden after a scrollbar scroll until the next click.
-        If Not chkScrollBar Then e.Graphics.DrawRectangle(New Pen(Color.DarkOrange, 5), CInt((Me.Width - 40) / 2) - 3, 1, 46, 46)
+        If Not chkScrollBar Then
+            Using cornice As New Pen(Color.DarkOrange, 5)
+                e.Graphics.DrawRectangle(cornice, CInt((Me.Width - 40) / 2) - 3, 1, 46, 46)
+            End Using
+        End If
     End Sub
 
     Private Sub HScrollBar1_Scroll(ByVal sender As Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles HScrollBar1.Scroll

@@ -129,6 +129,12 @@ Public Class Form1Tests
             Assert.False(File.Exists(Path.Combine(cartella, "a.png")))
             Assert.Equal(New String() {altro}, Lista(f).ToArray())
             Assert.Equal(Path.GetFileName(altro), f.lblPercorso.Text)
+            ' Deleting the last picture during the slideshow stops it, so no tick looks for a picture.
+            Clic(f, "btnPresentazione_Click", f.btnPresentazione)
+            Rispondi(Sub(dialogo) dialogo.DialogResult = DialogResult.Yes)
+            Clic(f, "btnElimina_Click", f.btnElimina)
+            Assert.Equal(0, Lista(f).Count)
+            Assert.False(f.Timer1.Enabled)
         End Using
     End Sub
 
@@ -187,6 +193,41 @@ Public Class Form1Tests
             Assert.Equal(Color.White.ToArgb(), foglio.GetPixel(101, 322).ToArgb())
             Assert.Equal(Color.White.ToArgb(), foglio.GetPixel(101, 778).ToArgb())
             Assert.False(pagina.HasMorePages)
+        End Using
+    End Sub
+
+    Private Function Stampa(f As ImageViewer.Form1) As Bitmap
+        Dim foglio As New Bitmap(850, 1100)
+        Using g = Graphics.FromImage(foglio)
+            g.Clear(Color.White)
+            Chiama(f, "PrintDocument1_PrintPage", f.PrintDocument1, New PrintPageEventArgs(g, New Rectangle(100, 100, 650, 900), New Rectangle(0, 0, 850, 1100), New PageSettings()))
+        End Using
+        Return foglio
+    End Function
+
+    <Fact>
+    Sub LaStampaSegueRotazioneEZoom()
+        Dim cartella = NuovaCartella(New Size(700, 500))
+        Using bmp As New Bitmap(1300, 900), g = Graphics.FromImage(bmp)
+            g.Clear(Color.Red)
+            g.FillRectangle(Brushes.Blue, 650, 0, 650, 900)
+            bmp.Save(Path.Combine(cartella, "b.png"), Imaging.ImageFormat.Png)
+        End Using
+        ' Left red, right blue; a quarter turn clockwise puts red on top, in a 623 x 900 box.
+        Using f = Avvia(Path.Combine(cartella, "b.png"))
+            Clic(f, "btnRuota", f.btnRuotaOrario)
+            Using foglio = Stampa(f)
+                Assert.Equal(Color.Red.ToArgb(), foglio.GetPixel(700, 150).ToArgb())
+                Assert.Equal(Color.Blue.ToArgb(), foglio.GetPixel(150, 950).ToArgb())
+            End Using
+        End Using
+        ' Zoomed out to 630 x 450, the picture is printed at that size.
+        Using f = Avvia(Path.Combine(cartella, "a.png"))
+            Clic(f, "btnZoom_Click", f.btnZoomIndietro)
+            Using foglio = Stampa(f)
+                Assert.Equal(Color.Red.ToArgb(), foglio.GetPixel(112, 327).ToArgb())
+                Assert.Equal(Color.White.ToArgb(), foglio.GetPixel(760, 550).ToArgb())
+            End Using
         End Using
     End Sub
 
