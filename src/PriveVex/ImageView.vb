@@ -85,7 +85,11 @@ Namespace PriveVex
             End Select
             ' The name goes at the top-left of the shifted outline and always uses the brush, even
             ' in Draw style.
-            g.DrawString(Field.Name, New Font("宋体", 12), Me.m_Brush, path.GetBounds.X, path.GetBounds.Y)
+            Dim nameFont As New Font("宋体", 12)
+            g.DrawString(Field.Name, nameFont, Me.m_Brush, path.GetBounds.X, path.GetBounds.Y)
+            nameFont.Dispose()
+            path.Dispose()
+            mix.Dispose()
         End Sub
         Public Sub New(ByVal Field As EyeBallFiled)
             MyBase.New()

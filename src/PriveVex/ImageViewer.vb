@@ -146,13 +146,17 @@ Partial Public Class ImageViewer
       End If
       If m_ScaleSize.Equals(Value) Then Exit Property
       ' A value that would make the scaled image smaller than 1 or larger than 100000 pixels on a
-      ' side is ignored without error.
-      If m_Image.Width * Value.Width < 1 Then Exit Property
-      If m_Image.Height * Value.Height < 1 Then Exit Property
-      If m_Image.Width * Value.Width > 100000 Then Exit Property
-      If m_Image.Height * Value.Height > 100000 Then Exit Property
+      ' side is ignored without error. With no image the value is kept for the next one.
+      If m_Image IsNot Nothing Then
+        If m_Image.Width * Value.Width < 1 Then Exit Property
+        If m_Image.Height * Value.Height < 1 Then Exit Property
+        If m_Image.Width * Value.Width > 100000 Then Exit Property
+        If m_Image.Height * Value.Height > 100000 Then Exit Property
+      End If
+      ' The offset grows by the ratio of the new scale to the old one.
+      Dim ratio As New SizeF(Value.Width / m_ScaleSize.Width, Value.Height / m_ScaleSize.Height)
       m_ScaleSize = Value
-      Me.ScrollPosition = New Point(CInt(Me.ScrollPosition.X * m_ScaleSize.Width), CInt(Me.ScrollPosition.Y * m_ScaleSize.Height))
+      Me.ScrollPosition = New Point(CInt(Me.ScrollPosition.X * ratio.Width), CInt(Me.ScrollPosition.Y * ratio.Height))
       ' Bars and limits are rebuilt for the new size, then ScrollBy(0, 0) re-clamps the position.
       SetScrollBarState()
       ScrollBy(0, 0)

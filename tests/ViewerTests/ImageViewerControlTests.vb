@@ -52,6 +52,17 @@ Public Class ImageViewerControlTests
             v.Zoom(300)
             Assert.Equal(New Size(800, 600), v.Mostrata)
             Assert.True(v.Controls(0).Visible Or v.Controls(1).Visible)
+            ' From 1.5 to 2 the offset grows by 2 / 1.5, so the same corner stays in view.
+            v.Zoom(1.5F)
+            v.ScrollPosition = New Point(-150, -60)
+            v.Zoom(2)
+            Assert.Equal(New Point(-200, -80), v.ScrollPosition)
+        End Using
+        ' A scale set before any image is kept for the image shown next.
+        Using v As New Visore With {.Size = New Size(200, 100)}
+            v.ScaleSize = New SizeF(2, 2)
+            v.Image = New Bitmap(40, 30)
+            Assert.Equal(New Size(80, 60), v.Mostrata)
         End Using
     End Sub
 
