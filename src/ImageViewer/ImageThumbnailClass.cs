@@ -803,6 +803,7 @@ namespace ImageViewer
                 )
             {
                 _private_ImageThumbnailGroupSelectedIndex = 0;
+                _private_ImageThumbnailGroupOriginIndex = 0;
                 _private_ImageThumbnailGroupCount = (int)Math.Ceiling(_private_ParentWindow._public_ImagePathCollection.Length / (double)_private_const_ImageThumbnailGroupSize);
                 NotifyPropertyChanged("ImageThumbnailChangeGroupButtonIsEnabled");
 
@@ -1322,6 +1323,8 @@ namespace ImageViewer
 
                                                     GraphicsTemp.Dispose();
 
+                                                    BitmapTemp1.Dispose();
+
                                                     IntPtr IntPtrTemp = BitmapTemp2.GetHbitmap();
 
                                                     System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(
@@ -1372,7 +1375,7 @@ namespace ImageViewer
 
                         if (_parameter_NextOrPrevious)
                         {
-                            if (IntImageIndexTemp < _private_const_ImageThumbnailGroupSize - 1)
+                            if (IntImageIndexTemp < _private_const_ImageThumbnailGroupSize)
                             {
                                 while (IntImageIndexTemp < _private_const_ImageThumbnailGroupSize)
                                 {
@@ -1386,7 +1389,7 @@ namespace ImageViewer
                         }
                         else
                         {
-                            if (IntImageIndexTemp > 0)
+                            if (IntImageIndexTemp > -1)
                             {
                                 while (IntImageIndexTemp > -1)
                                 {
