@@ -67,9 +67,8 @@ namespace ImageViewer
 			// not wrap.
 			if(selectedFileIndex < selectedFiles.Length)
 			{
-				Image tempImage = System.Drawing.Image.FromFile(selectedFiles[selectedFileIndex]);
 				Image previousImage = pictureBox1.Image;
-				pictureBox1.Image = tempImage;
+				pictureBox1.Image = Image.FromFile(selectedFiles[selectedFileIndex]);
 				if (previousImage != null) previousImage.Dispose();
 				selectedFileIndex++;
 				// Each new picture starts unzoomed.
@@ -88,7 +87,6 @@ namespace ImageViewer
 			{
 				return;
 			}
-			using (Bitmap bm = new Bitmap(pictureBox1.Width, pictureBox1.Height))
 			using (Graphics g = pictureBox1.CreateGraphics())
 			{
 				// Only the top-left part of the source, 1/zoomFactor of its size, is stretched over
