@@ -255,11 +255,11 @@ namespace ImageViewer
             {
                 if (e.Delta > 0)
                 {
-                    _private_ImageDisplayerData.FrameA();
+                    _private_ImageDisplayerData.PreviousFrame();
                 }
                 else
                 {
-                    _private_ImageDisplayerData.FrameB();
+                    _private_ImageDisplayerData.NextFrame();
                 }
             }
             else
@@ -281,7 +281,7 @@ namespace ImageViewer
         /// <param name="e"></param>
         private void ImageFrameIndexDisplayerSub_Click(object sender, RoutedEventArgs e)
         {
-            _private_ImageDisplayerData.FrameA();
+            _private_ImageDisplayerData.PreviousFrame();
         }
         
         /// <summary>
@@ -291,7 +291,7 @@ namespace ImageViewer
         /// <param name="e"></param>
         private void ImageFrameIndexDisplayerAdd_Click(object sender, RoutedEventArgs e)
         {
-            _private_ImageDisplayerData.FrameB();
+            _private_ImageDisplayerData.NextFrame();
         }
         
         #endregion

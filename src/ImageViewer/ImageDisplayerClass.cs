@@ -119,10 +119,10 @@ namespace ImageViewer
             _private_ParentWindow = _parameter_ParentWindow;
 
 
-            //Conrtol and language.
-            string ParameterTemp = CultureInfo.CurrentCulture.ThreeLetterWindowsLanguageName.ToUpper();
+            //Control and language.
+            string LanguageNameTemp = CultureInfo.CurrentCulture.ThreeLetterWindowsLanguageName.ToUpper();
 
-            switch (ParameterTemp)
+            switch (LanguageNameTemp)
             {
                 case "CHT":
                     {
@@ -210,7 +210,7 @@ namespace ImageViewer
         /// <summary>
         /// 帧序列減
         /// </summary>
-        internal void FrameA()
+        internal void PreviousFrame()
         {
             ChangeFrame(-1);
         }
@@ -218,7 +218,7 @@ namespace ImageViewer
         /// <summary>
         /// 帧序列加
         /// </summary>
-        internal void FrameB()
+        internal void NextFrame()
         {
             ChangeFrame(1);
         }

@@ -56,15 +56,13 @@ namespace ImageViewer
 
                         if (_private_ImageThumbnailGroupCount > 1)
                         {
-                            int IntTemp = _private_ImageThumbnailGroupSelectedIndex;
-
-                            IntTemp = GetCorrectGroupIndex(
+                            int IntGroupIndexTemp = GetCorrectGroupIndex(
                                 (int)Math.Floor(_private_ParentWindow._public_ImageDisplayerImageThumbnailSelectedIndex / (double)_private_const_ImageThumbnailGroupSize)
                                 );
 
-                            if (_private_ImageThumbnailGroupSelectedIndex != IntTemp)
+                            if (_private_ImageThumbnailGroupSelectedIndex != IntGroupIndexTemp)
                             {
-                                _private_ImageThumbnailGroupSelectedIndex = IntTemp;
+                                _private_ImageThumbnailGroupSelectedIndex = IntGroupIndexTemp;
 
                                 CreateImageThumbnail(true);
                             }
@@ -774,10 +772,10 @@ namespace ImageViewer
             TranslateTransform3DTemp2 = null;
 
 
-            //Conrtol and language.
-            string ParameterTemp = CultureInfo.CurrentCulture.ThreeLetterWindowsLanguageName.ToUpper();
+            //Control and language.
+            string LanguageNameTemp = CultureInfo.CurrentCulture.ThreeLetterWindowsLanguageName.ToUpper();
 
-            switch (ParameterTemp)
+            switch (LanguageNameTemp)
             {
                 case "CHT":
                     {
@@ -920,12 +918,12 @@ namespace ImageViewer
         {
             if (_private_ImageThumbnailGroupLength > 0)
             {
-                double DoubleTemp = _parameter_HorizontalPosition - _private_ImageThumbnailMouseLastHorizontalPosition;
-                if (DoubleTemp < 0)
+                double DoubleMoveTemp = _parameter_HorizontalPosition - _private_ImageThumbnailMouseLastHorizontalPosition;
+                if (DoubleMoveTemp < 0)
                 {
                     ImageThumbnailCameraAngle += _private_ImageThumbnailAngleOffsetValue;
                 }
-                else if (DoubleTemp > 0)
+                else if (DoubleMoveTemp > 0)
                 {
                     ImageThumbnailCameraAngle -= _private_ImageThumbnailAngleOffsetValue;
                 }
@@ -1271,37 +1269,35 @@ namespace ImageViewer
                                         {
                                             try
                                             {
-                                                int IntTemp1 = _private_const_ImageThumbnailSize;
-                                                int IntTemp2 = _private_const_ImageThumbnailSize;
+                                                int IntWidthTemp = _private_const_ImageThumbnailSize;
+                                                int IntHeightTemp = _private_const_ImageThumbnailSize;
 
                                                 byte[] ByteTemp = new byte[_private_const_ImageThumbnailByteLength];
 
                                                 try
                                                 {
-                                                    System.Drawing.Bitmap BitmapTemp1;
+                                                    System.Drawing.Bitmap BitmapFileTemp = new System.Drawing.Bitmap(_ImageFilePath);
 
-                                                    BitmapTemp1 = BitmapTemp1 = new System.Drawing.Bitmap(_ImageFilePath);
-
-                                                    if (BitmapTemp1.Height > _private_const_ImageThumbnailSize || BitmapTemp1.Width > _private_const_ImageThumbnailSize)
+                                                    if (BitmapFileTemp.Height > _private_const_ImageThumbnailSize || BitmapFileTemp.Width > _private_const_ImageThumbnailSize)
                                                     {
-                                                        if (BitmapTemp1.Height > BitmapTemp1.Width)
+                                                        if (BitmapFileTemp.Height > BitmapFileTemp.Width)
                                                         {
-                                                            IntTemp1 = _private_const_ImageThumbnailSize * BitmapTemp1.Width / BitmapTemp1.Height;
+                                                            IntWidthTemp = _private_const_ImageThumbnailSize * BitmapFileTemp.Width / BitmapFileTemp.Height;
                                                         }
                                                         else
                                                         {
-                                                            IntTemp2 = _private_const_ImageThumbnailSize * BitmapTemp1.Height / BitmapTemp1.Width;
+                                                            IntHeightTemp = _private_const_ImageThumbnailSize * BitmapFileTemp.Height / BitmapFileTemp.Width;
                                                         }
                                                     }
                                                     else
                                                     {
-                                                        IntTemp2 = BitmapTemp1.Height;
-                                                        IntTemp1 = BitmapTemp1.Width;
+                                                        IntHeightTemp = BitmapFileTemp.Height;
+                                                        IntWidthTemp = BitmapFileTemp.Width;
                                                     }
 
-                                                    System.Drawing.Bitmap BitmapTemp2 = new System.Drawing.Bitmap(_private_const_ImageThumbnailSize, _private_const_ImageThumbnailSize, System.Drawing.Imaging.PixelFormat.Format32bppArgb);
+                                                    System.Drawing.Bitmap BitmapThumbnailTemp = new System.Drawing.Bitmap(_private_const_ImageThumbnailSize, _private_const_ImageThumbnailSize, System.Drawing.Imaging.PixelFormat.Format32bppArgb);
 
-                                                    System.Drawing.Graphics GraphicsTemp = System.Drawing.Graphics.FromImage(BitmapTemp2);
+                                                    System.Drawing.Graphics GraphicsTemp = System.Drawing.Graphics.FromImage(BitmapThumbnailTemp);
 
                                                     GraphicsTemp.SmoothingMode = System.Drawing.Drawing2D.SmoothingMode.HighQuality;
 
@@ -1312,20 +1308,20 @@ namespace ImageViewer
                                                     GraphicsTemp.Clear(System.Drawing.Color.Transparent);
 
                                                     GraphicsTemp.DrawImage(
-                                                        BitmapTemp1,
-                                                        (_private_const_ImageThumbnailSize - IntTemp1) / 2,
-                                                        (_private_const_ImageThumbnailSize - IntTemp2) / 2,
-                                                        IntTemp1,
-                                                        IntTemp2
+                                                        BitmapFileTemp,
+                                                        (_private_const_ImageThumbnailSize - IntWidthTemp) / 2,
+                                                        (_private_const_ImageThumbnailSize - IntHeightTemp) / 2,
+                                                        IntWidthTemp,
+                                                        IntHeightTemp
                                                         );
 
                                                     GraphicsTemp.Flush();
 
                                                     GraphicsTemp.Dispose();
 
-                                                    BitmapTemp1.Dispose();
+                                                    BitmapFileTemp.Dispose();
 
-                                                    IntPtr IntPtrTemp = BitmapTemp2.GetHbitmap();
+                                                    IntPtr IntPtrTemp = BitmapThumbnailTemp.GetHbitmap();
 
                                                     System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(
                                                         IntPtrTemp,
@@ -1341,7 +1337,7 @@ namespace ImageViewer
 
                                                     StaticFunction.DeleteObject(IntPtrTemp);
 
-                                                    BitmapTemp2.Dispose();
+                                                    BitmapThumbnailTemp.Dispose();
                                                 }
                                                 catch { }
 

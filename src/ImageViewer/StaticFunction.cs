@@ -15,7 +15,7 @@ namespace ImageViewer
 
         internal static bool OpenImageFile(ref string[] _parameter_ref_FilePathCollection)
         {
-            OpenFileDialog PrivateImageFileDialog = new OpenFileDialog()
+            OpenFileDialog OpenFileDialogTemp = new OpenFileDialog()
             {
                 Title = "Select Images",
                 CheckFileExists = true,
@@ -32,16 +32,16 @@ namespace ImageViewer
                 FilterIndex = 1,
                 InitialDirectory = _private_ImageDirectoryPath
             };
-            if (PrivateImageFileDialog.ShowDialog() == true && PrivateImageFileDialog.FileNames.Length > 0)
+            if (OpenFileDialogTemp.ShowDialog() == true && OpenFileDialogTemp.FileNames.Length > 0)
             {
-                if (PrivateImageFileDialog.FileNames.Length > 1)
+                if (OpenFileDialogTemp.FileNames.Length > 1)
                 {
-                    _private_ImageDirectoryPath = Path.GetDirectoryName(PrivateImageFileDialog.FileName);
-                    _parameter_ref_FilePathCollection = PrivateImageFileDialog.FileNames;
+                    _private_ImageDirectoryPath = Path.GetDirectoryName(OpenFileDialogTemp.FileName);
+                    _parameter_ref_FilePathCollection = OpenFileDialogTemp.FileNames;
                 }
                 else
                 {
-                    _parameter_ref_FilePathCollection = GetFileNames(PrivateImageFileDialog.FileName);
+                    _parameter_ref_FilePathCollection = GetFileNames(OpenFileDialogTemp.FileName);
                 }
                 return true;
             }
