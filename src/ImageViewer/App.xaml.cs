@@ -20,7 +20,7 @@ namespace ImageViewer
             string imagePath = null;
             if (e.Args.Length > 0)
             {
-                imagePath = e.Args[0].ToString();
+                imagePath = e.Args[0];
                 if (!File.Exists(imagePath))
                 {
                     imagePath = null;
