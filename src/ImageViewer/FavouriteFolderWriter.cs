@@ -290,7 +290,6 @@ namespace ImageViewer
         {
             bool returnValue = false;
             bool keepRemoving = false;
-            TagEncrypter tempTagEncrypter = new TagEncrypter();
             while (!keepRemoving)
             {
                 foreach (List<string> folderInSub in allFolders)
@@ -298,7 +297,7 @@ namespace ImageViewer
                     foreach (string item in folderInSub)
                     {
                         string[] subFolder = item.Split('\t');
-                        if (subFolder.Length > 1 && tempTagEncrypter.Decrypt(subFolder[1]).Equals(link))
+                        if (subFolder.Length > 1 && tEncrpyter.Decrypt(subFolder[1]).Equals(link))
                         {
                             returnValue = true;
                             keepRemoving = true;

@@ -52,7 +52,6 @@ namespace ImageViewer
         private void loadFolders()
         {
             listBox.Items.Clear();
-            allFolders = new List<List<string>>();
             allFolders = ffWriter.readFolder();
             foreach (List<String> folder in allFolders)
             {

@@ -75,7 +75,7 @@ namespace ImageViewer
                                 ViewModel.ImageSet imageSet = new ViewModel.ImageSet();
                                 imageSet.ImagePath = line;
                                 imageSet.ImageName = Path.GetFileName(line);
-                                values.Add(imageSet as object);
+                                values.Add(imageSet);
                                 line = sr.ReadLine();
                             }
                             imageData.Add(values);

@@ -107,8 +107,6 @@ namespace ImageViewer
             string directoryname = URLTextBox.Text;
             DirectoryInfo diForSubmit = new DirectoryInfo(directoryname);
 
-            Stopwatch stopWatch = new Stopwatch();
-
             if (diForSubmit.Exists)
             {
                 if (directoryname.Contains(":")) diForSubmit = new DirectoryInfo(directoryname + "\\");
@@ -142,8 +140,7 @@ namespace ImageViewer
         /// </summary>
         private void treeView_MouseDoubleClick(object sender, MouseButtonEventArgs e)
         {
-            TextBlock tempTextBlock = new TextBlock();
-            if (e.OriginalSource.GetType().Equals(tempTextBlock.GetType()))
+            if (e.OriginalSource.GetType().Equals(typeof(TextBlock)))
             {
                 URLSubmitBtn.RaiseEvent(new RoutedEventArgs(Button.ClickEvent));
             }
@@ -534,7 +531,7 @@ namespace ImageViewer
                                 img.Source = result;
                             }
                         }
-                        catch (Exception ex)
+                        catch (Exception)
                         {
                             img.Source = new BitmapImage(new Uri(@"pack://application:,,,/Images/transparent.png"));
                         }

@@ -75,8 +75,6 @@ namespace ImageViewer
         {
             listBox.ItemTemplate = (DataTemplate)FindResource("MyFolderItemTemplate");
             listBox.Items.Clear();
-            allFolders = new List<List<object>>();
-
             allFolders = ffWriter.readFolder();
 
             foreach (List<object> subFolder in allFolders)
@@ -126,9 +124,8 @@ namespace ImageViewer
             {
                 if (image != null)
                 {
-                    ViewModel.ImageSet imageAdd = new ViewModel.ImageSet();
+                    ViewModel.ImageSet imageAdd = image as ImageSet;
                     System.Windows.Controls.Image value = new System.Windows.Controls.Image();
-                    imageAdd = image as ImageSet;
                     value.Tag = imageAdd.ImagePath;
                     imageAdd.ImageFile = value;
                     value.Source = new BitmapImage(new Uri(imageAdd.ImagePath, UriKind.Absolute));
