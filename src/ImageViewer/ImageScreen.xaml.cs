@@ -51,11 +51,11 @@ namespace ImageViewer
         {
             if (!mainImage.IsMouseCaptured) return;
 
-            var tt = e.MouseDevice.GetPosition(ImageBorder);
+            var position = e.MouseDevice.GetPosition(ImageBorder);
 
             Matrix m = mainImage.RenderTransform.Value;
-            m.OffsetX = origin.X + (tt.X - start.X);
-            m.OffsetY = origin.Y + (tt.Y - start.Y);
+            m.OffsetX = origin.X + (position.X - start.X);
+            m.OffsetY = origin.Y + (position.Y - start.Y);
             mainImage.RenderTransform = new MatrixTransform(m);
         }
 
@@ -341,13 +341,13 @@ namespace ImageViewer
         }
         private void ImageScreenWindow_MouseWheel(object sender, MouseWheelEventArgs e)
         {
-            var tt = e.MouseDevice.GetPosition(this.mainImage);
+            var position = e.MouseDevice.GetPosition(this.mainImage);
 
             Matrix m = mainImage.RenderTransform.Value;
             if (e.Delta > 0)
-                m.ScaleAtPrepend(1.1, 1.1, tt.X, tt.Y);
+                m.ScaleAtPrepend(1.1, 1.1, position.X, position.Y);
             else
-                m.ScaleAtPrepend(1 / 1.1, 1 / 1.1, tt.X, tt.Y);
+                m.ScaleAtPrepend(1 / 1.1, 1 / 1.1, position.X, position.Y);
 
             mainImage.RenderTransform = new MatrixTransform(m);
         }

@@ -490,10 +490,10 @@ namespace ImageViewer
             {
                 case 1:
                     NaturalComparer NC = new NaturalComparer();
-                    Array.Sort(input, (f2, f1) => NC.Compare(f2.FullName, f1.FullName));
+                    Array.Sort(input, (f1, f2) => NC.Compare(f1.FullName, f2.FullName));
                     break;
                 case 2:
-                    Array.Sort(input, (f2, f1) => f2.CreationTime.CompareTo(f1.CreationTime));
+                    Array.Sort(input, (f1, f2) => f1.CreationTime.CompareTo(f2.CreationTime));
                     break;
             }
         }
