@@ -68,14 +68,14 @@ Namespace PriveVex
         ''' the constructor.
         ''' </summary>
         Public Sub Draw(ByVal g As Graphics, ByVal ptOffset As Point) Implements IImageViewDrawObject.Draw
-            Dim mix As New Matrix
+            Dim offsetMatrix As New Matrix
             ' Moves every path point by the offset, so a point at (10, 20) with offset (5, -3) is
             ' drawn at (15, 17).
-            mix.Translate(ptOffset.X, ptOffset.Y)
+            offsetMatrix.Translate(ptOffset.X, ptOffset.Y)
             ' Work on a copy so the stored path keeps its own coordinates; transforming it in
             ' place would shift it again by the offset on every redraw.
             Dim path As GraphicsPath = CType(Me.m_Field.Path.Clone, GraphicsPath)
-            path.Transform(mix)
+            path.Transform(offsetMatrix)
             ' Any other style draws no shape, only the name.
             Select Case Me.m_Style
                 Case EyeBallStyle.Draw
@@ -89,7 +89,7 @@ Namespace PriveVex
             g.DrawString(Field.Name, nameFont, Me.m_Brush, path.GetBounds.X, path.GetBounds.Y)
             nameFont.Dispose()
             path.Dispose()
-            mix.Dispose()
+            offsetMatrix.Dispose()
         End Sub
         Public Sub New(ByVal Field As EyeBallFiled)
             MyBase.New()

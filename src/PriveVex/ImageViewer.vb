@@ -331,7 +331,7 @@ Partial Public Class ImageViewer
 
   Public Sub RotateFlip(ByVal rotateFlipType As RotateFlipType)
     If m_Image Is Nothing Then Exit Sub
-    Dim refreashNeeded As Boolean = False
+    Dim refreshNeeded As Boolean = False
     ' Offsets are computed from the size and position before rotation, so the same part of the
     ' image stays in view.
     Dim needSaveScroll As Point
@@ -339,15 +339,15 @@ Partial Public Class ImageViewer
     If (rotateFlipType = Drawing.RotateFlipType.Rotate90FlipNone) Then
       needSaveScroll.Y = CInt((DisplaySize.Height / 2) - (DisplaySize.Width / 2) + ScrollPosition.X)
       needSaveScroll.X = CInt((DisplaySize.Height / 2) - ScrollPosition.Y + (DisplaySize.Width / 2) - (Image.Height * ScaleSize.Height))
-      refreashNeeded = True
+      refreshNeeded = True
     ElseIf (rotateFlipType = Drawing.RotateFlipType.Rotate270FlipNone) Then
       needSaveScroll.X = CInt((DisplaySize.Width / 2) - (DisplaySize.Height / 2) + ScrollPosition.Y)
       needSaveScroll.Y = CInt((DisplaySize.Height / 2) - ScrollPosition.X + (DisplaySize.Width / 2) - (Image.Width * ScaleSize.Width))
-      refreashNeeded = True
+      refreshNeeded = True
     ElseIf (rotateFlipType = Drawing.RotateFlipType.Rotate180FlipNone) Then
       needSaveScroll.X = CType((DisplaySize.Width - ScrollPosition.X - (Image.Width * ScaleSize.Width)), Integer)
       needSaveScroll.Y = CType((DisplaySize.Height - ScrollPosition.Y - (Image.Height * ScaleSize.Height)), Integer)
-      refreashNeeded = True
+      refreshNeeded = True
     End If
 
     m_Image.RotateFlip(rotateFlipType)
@@ -358,7 +358,7 @@ Partial Public Class ImageViewer
     ResetScroll()
     SetScrollBarState()
 
-    If refreashNeeded AndAlso ((Me.DisplayMode = DisplayMode.Normal) Or _
+    If refreshNeeded AndAlso ((Me.DisplayMode = DisplayMode.Normal) Or _
                               (Me.DisplayMode = DisplayMode.FitHeight) Or _
                               (Me.DisplayMode = DisplayMode.FitWidth)) Then
       ScrollPosition = needSaveScroll
