@@ -650,7 +650,7 @@ namespace ImageViewer
                     Text = ""
                 };
 
-                ModelVisual3D ModelVisual3DTemp1 = new ModelVisual3D()
+                ModelVisual3D ModelVisual3DPositionTemp = new ModelVisual3D()
                 {
                     Transform = new Transform3DGroup()
                     {
@@ -662,18 +662,18 @@ namespace ImageViewer
                     }
                 };
 
-                ModelVisual3D ModelVisual3DTemp2 = new ModelVisual3D()
+                ModelVisual3D ModelVisual3DAngleTemp = new ModelVisual3D()
                 {
                     Transform = _private_ImageThumbnailAngleTransformCollection[IndexTemp]
                 };
 
-                ModelVisual3DTemp2.Children.Add(new ModelVisual3D()
+                ModelVisual3DAngleTemp.Children.Add(new ModelVisual3D()
                 {
                     Content = (GeometryModel3D)System.Windows.Application.Current.Resources["WaitSignalLight"],
                     Transform = _private_ImageThumbnailLoadingWaitSignalLightSwitchTransformCollection[IndexTemp]
                 });
 
-                ModelVisual3DTemp2.Children.Add(new Viewport2DVisual3D()
+                ModelVisual3DAngleTemp.Children.Add(new Viewport2DVisual3D()
                 {
                     Geometry = (MeshGeometry3D)System.Windows.Application.Current.Resources["RecA"],
 
@@ -708,7 +708,7 @@ namespace ImageViewer
                     }
                 });
 
-                ModelVisual3DTemp2.Children.Add(new Viewport2DVisual3D()
+                ModelVisual3DAngleTemp.Children.Add(new Viewport2DVisual3D()
                 {
                     Geometry = (MeshGeometry3D)System.Windows.Application.Current.Resources["RecB"],
 
@@ -745,7 +745,7 @@ namespace ImageViewer
                     }
                 });
 
-                ModelVisual3DTemp2.Children.Add(new Viewport2DVisual3D()
+                ModelVisual3DAngleTemp.Children.Add(new Viewport2DVisual3D()
                 {
                     Geometry = (MeshGeometry3D)System.Windows.Application.Current.Resources["ImagePosition"],
 
@@ -763,9 +763,9 @@ namespace ImageViewer
                     }
                 });
 
-                ModelVisual3DTemp1.Children.Add(ModelVisual3DTemp2);
+                ModelVisual3DPositionTemp.Children.Add(ModelVisual3DAngleTemp);
 
-                ImageThumbnailDesktop.Children.Add(ModelVisual3DTemp1);
+                ImageThumbnailDesktop.Children.Add(ModelVisual3DPositionTemp);
             }
 
             ScaleTransform3DTemp1 = null;
