@@ -52,14 +52,14 @@ Public Class Form1
         Dim argomenti() As String = Environment.CommandLine.Split(New Char() {""""c})
 
         'Caricamento cursori
-        Dim stream As IO.MemoryStream
-        Dim stream2 As IO.MemoryStream
-        stream = New IO.MemoryStream(My.Resources.mano)
-        stream2 = New IO.MemoryStream(My.Resources.pugno)
-        cursoreMano = New Cursor(stream)
-        cursorePugno = New Cursor(stream2)
-        stream.Close()
-        stream2.Close()
+        Dim streamMano As IO.MemoryStream
+        Dim streamPugno As IO.MemoryStream
+        streamMano = New IO.MemoryStream(My.Resources.mano)
+        streamPugno = New IO.MemoryStream(My.Resources.pugno)
+        cursoreMano = New Cursor(streamMano)
+        cursorePugno = New Cursor(streamPugno)
+        streamMano.Close()
+        streamPugno.Close()
 
         Location = New Point(0, 0)
         ' Location (0,0) is used as given because StartPosition is Manual, and with no border the
